@@ -1,0 +1,4 @@
+Partial Class frmMovtoVeiculo
+    Inherits System.Windows.Forms.Form
+
+End Class
