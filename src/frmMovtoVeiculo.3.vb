@@ -250,17 +250,15 @@ Partial Public Class frmMovtoVeiculo
                     txtHoraSaida.TextMaskFormat = MaskFormat.ExcludePromptAndLiterals
                     If txtHoraSaida.Text.Length > 0 Then
                         txtHoraSaida.TextMaskFormat = MaskFormat.IncludeLiterals
-                        ' This writes the departure picker's value, not the typed time. The time
-                        ' field only decides whether the update runs.
-                        Call Executar("update os set data_atend_alocacao='" & Format(txtData.Value, "yyyy-MM-dd HH:mm:ss") & "' where id=" & rs.Fields("id").Value & " and id_sub=" & rs.Fields("id_sub").Value, True, True, qtdeRegistros)
+                        ' The departure date with the typed departure time, as Salvar writes it.
+                        Call Executar("update os set data_atend_alocacao='" & Format(Convert.ToDateTime(Format(txtData.Value, "yyyy-MM-dd") & " " & txtHoraSaida.Text), "yyyy-MM-dd HH:mm:ss") & "' where id=" & rs.Fields("id").Value & " and id_sub=" & rs.Fields("id_sub").Value, True, True, qtdeRegistros)
                     End If
                     If txtKmSaida.Text.Length > 0 Then sSQL &= "km_saida=" & NumeroSQL(Replace(Replace(txtKmSaida.Text, ".", ""), ",", ".")) & ","
                     txtHoraChegada.TextMaskFormat = MaskFormat.ExcludePromptAndLiterals
                     If txtHoraChegada.Text.Length > 0 Then
                         txtHoraChegada.TextMaskFormat = MaskFormat.IncludeLiterals
-                        ' This also takes the departure picker's value, not the arrival date or
-                        ' the typed time.
-                        Call Executar("update os set data_atend_fim='" & Format(txtData.Value, "yyyy-MM-dd HH:mm:ss") & "' where id=" & rs.Fields("id").Value & " and id_sub=" & rs.Fields("id_sub").Value, True, True, qtdeRegistros)
+                        ' The arrival date with the typed arrival time.
+                        Call Executar("update os set data_atend_fim='" & Format(Convert.ToDateTime(Format(dtpDataChegada.Value, "yyyy-MM-dd") & " " & txtHoraChegada.Text), "yyyy-MM-dd HH:mm:ss") & "' where id=" & rs.Fields("id").Value & " and id_sub=" & rs.Fields("id_sub").Value, True, True, qtdeRegistros)
                     End If
                     '--------------------------------------------------------------------------------------------------------------------
                     rs.MoveNext()

@@ -7,7 +7,7 @@ Partial Public Class frmMovtoVeiculo_old
 
     Public Sub New(ByVal pStrBD_MelreLia As String, ByVal pStrBD_Veiculos As String, ByVal pStrBD_Vida As String, ByVal pId_Movto_Veiculo As Double, Optional pProtocolo As String = "", Optional pSub_Protocolo As String = "")
         InitializeComponent()
-        bd_melrelia = pStrBD_MelreLia
+        bd_linkcenter = pStrBD_MelreLia
         bd_veiculos = pStrBD_Veiculos
         bd_vida = pStrBD_Vida
         mes_ano = classPrincipal.GetConfig("ano_mes", Nothing, bd_veiculos, "")
@@ -160,7 +160,7 @@ Partial Public Class frmMovtoVeiculo_old
         ' An id of 0 means a new entry taken from the protocol and sub-protocol. Any other value
         ' reloads an existing entry.
         If id_movto_veiculo = 0 Then
-            LocalizarOSMelreLia(protocolo, sub_protocolo)
+            LocalizarOSLinkCenter(Val(protocolo), Val(sub_protocolo))
         Else
             Me.Localizar(id_movto_veiculo)
         End If
@@ -173,7 +173,7 @@ Partial Public Class frmMovtoVeiculo_old
 
     Private Sub txtCodigo_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles txtCodigoVeiculo.KeyDown
         If e.KeyCode = Keys.F3 Then
-            PesquisarVeiculo(Me, "LocalizarVeiculoID", bd_veiculos)
+            PesquisarVeiculo(Me, "LocalizarVeiculoID")
         ElseIf e.KeyCode = Keys.Enter And txtCodigoVeiculo.Text.Length > 0 Then
             LocalizarVeiculoID(Convert.ToDouble(txtCodigoVeiculo.Text))
         End If
@@ -276,7 +276,7 @@ Partial Public Class frmMovtoVeiculo_old
 
     Private Sub Button1_Click(sender As Object, e As EventArgs) Handles Button1.Click
 
-        PesquisarVeiculo(Me, "LocalizarVeiculoID", bd_veiculos)
+        PesquisarVeiculo(Me, "LocalizarVeiculoID")
 
     End Sub
 

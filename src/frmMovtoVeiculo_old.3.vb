@@ -75,7 +75,7 @@ Partial Public Class frmMovtoVeiculo_old
     End Sub
     Private Sub txtCodigoColaborador_KeyDown(sender As Object, e As KeyEventArgs) Handles txtCodigoColaborador.KeyDown
         If e.KeyCode = Keys.F3 Then
-            modPesquisa.PesquisarColaborador(Me, "LocalizarColaborador", bd_veiculos)
+            modPesquisa.PesquisarColaborador(Me, "LocalizarColaborador")
         ElseIf e.KeyCode = Keys.Enter And txtCodigoColaborador.Text.Length > 0 Then
             LocalizarColaborador(txtCodigoColaborador.Text)
         End If

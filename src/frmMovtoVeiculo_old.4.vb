@@ -224,12 +224,15 @@ Partial Public Class frmMovtoVeiculo_old
 
                 If txtHoraChegada.Text.Length > 0 Then
                     txtHoraChegada.TextMaskFormat = MaskFormat.IncludeLiterals
-                    sql = sql & ",data_atend_fim='" & Format(Convert.ToDateTime(Format(dtpDataChegada.Value, "yyyy-MM-dd") & " " & txtHoraChegada.Text), "yyyy-MM-dd HH:mm:ss") & "'"
+                    sql = sql & If(sql.EndsWith(" set "), "", ",") & "data_atend_fim='" & Format(Convert.ToDateTime(Format(dtpDataChegada.Value, "yyyy-MM-dd") & " " & txtHoraChegada.Text), "yyyy-MM-dd HH:mm:ss") & "'"
                 End If
 
-                sql = sql & " where id=" & NumeroSql(item.SubItems(0).Text) & " and id_sub=" & NumeroSql(item.SubItems(1).Text)
+                ' With neither time typed there is nothing to update.
+                If Not sql.EndsWith(" set ") Then
+                    sql = sql & " where id=" & NumeroSql(item.SubItems(0).Text) & " and id_sub=" & NumeroSql(item.SubItems(1).Text)
 
-                Executar(sql)
+                    Executar(sql)
+                End If
             Next
         End If
 
@@ -370,7 +373,7 @@ Partial Public Class frmMovtoVeiculo_old
         Dim sql As String = "insert into " & bd_veiculos & ".movto_veiculo_os set "
 
         If txtCodigoMovto_OS.Text.Length > 0 Then
-            sql = "update movto_veiculo_os set "
+            sql = "update " & bd_veiculos & ".movto_veiculo_os set "
         End If
 
         sql = sql & "id_movto_veiculo=" & NumeroSql(txtCodigoPrincipal.Text) & ",sub_protocolo=" & NumeroSql(txtSubProtocolo.Text) & ",protocolo=" & NumeroSql(txtProtocolo.Text) & ",descricao='" & EscaparSql(txtDescricaoOS.Text) & "'"
@@ -382,7 +385,7 @@ Partial Public Class frmMovtoVeiculo_old
         Executar(sql)
 
         If txtCodigoMovto_OS.Text.Length <= 0 Then
-            txtCodigoMovto_OS.Text = GetLastInsertID(bd_veiculos & ".movto_veiculo_det")
+            txtCodigoMovto_OS.Text = GetLastInsertID(bd_veiculos & ".movto_veiculo_os")
         Else
             Dim item_OS As ListViewItem
 
@@ -440,6 +443,6 @@ Partial Public Class frmMovtoVeiculo_old
     End Sub
 
     Private Sub btPesquisar_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btPesquisar.Click
-        PesquisarMovtoVeiculo(Me, "Localizar", bd_veiculos)
+        PesquisarMovtoVeiculo(Me, "Localizar")
     End Sub
 End Class

@@ -34,7 +34,7 @@ Partial Public Class frmMovtoVeiculo_old
 
     Private Sub txtCodigo_KeyDown1(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles txtCodigo.KeyDown
         If e.KeyCode = Keys.F3 Then
-            PesquisarMovtoVeiculo(Me, "Localizar", bd_veiculos)
+            PesquisarMovtoVeiculo(Me, "Localizar")
         ElseIf e.KeyCode = Keys.Enter And txtCodigo.Text.Length > 0 Then
             Localizar(txtCodigo.Text)
         End If
@@ -156,7 +156,7 @@ Partial Public Class frmMovtoVeiculo_old
         Dim rst As New ADODB.Recordset
 
         txtProtocolo.Text = ""
-        txtDescricao.Text = ""
+        txtDescricaoOS.Text = ""
         txtSubProtocolo.Text = ""
 
         If classMySQL.Consultar(sql, rst, True) Then
@@ -203,11 +203,11 @@ Partial Public Class frmMovtoVeiculo_old
 
     Private Sub Button4_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles Button4.Click
         ' One confirmation covers every selected order link. Each link that is deleted shows its
-        ' own success message.
+        ' own success message. The link row id stands in column 3.
         If MsgBox("Deseja excluir o registro selecionado?", MsgBoxStyle.Question + MsgBoxStyle.YesNo, "Exclusão") = MsgBoxResult.Yes Then
             For Each itm As ListViewItem In lvOS.SelectedItems
                 'Excluir do banco
-                If classMySQL.Executar("delete from " & bd_veiculos & ".movto_veiculo_os where id=" & Val(itm.SubItems(0).Text)) Then
+                If classMySQL.Executar("delete from " & bd_veiculos & ".movto_veiculo_os where id=" & Val(itm.SubItems(3).Text)) Then
                     itm.Remove()
                     MsgBox("Registro excluído com sucesso.", MsgBoxStyle.Information, "Excluído")
                 End If
@@ -236,7 +236,7 @@ Partial Public Class frmMovtoVeiculo_old
     End Sub
 
     Private Sub btPesqColaborador_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btPesqColaborador.Click
-        PesquisarColaborador(Me, "LocalizarColaborador", bd_veiculos)
+        PesquisarColaborador(Me, "LocalizarColaborador")
     End Sub
 
     Private Sub btHoraInicioMunk_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btHoraInicioMunck.Click
