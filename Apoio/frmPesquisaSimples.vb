@@ -108,7 +108,7 @@ Namespace UI
         End Sub
 
         Private Sub frmPesquisaSimples_KeyDown(ByVal sender As Object, ByVal e As KeyEventArgs) Handles Me.KeyDown
-            If e.KeyCode = Keys.Enter Then
+            If e.KeyCode = Keys.Enter And Not cmbColuna.Focused Then
                 e.SuppressKeyPress = True
                 Escolher()
             ElseIf e.KeyCode = Keys.Escape Then

@@ -49,6 +49,15 @@ Module modImpressao
         AddHandler documento.PrintPage, AddressOf ImprimirPagina
         Dim visualizacao As New PrintPreviewDialog
         visualizacao.Document = documento
+        ' Under Mono the print button of the preview's own toolbar prints nothing, and the preview
+        ' leaves its own controller on the document: the page is printed here.
+        For Each barra As ToolBar In visualizacao.Controls.OfType(Of ToolBar)()
+            AddHandler barra.ButtonClick, Sub(s, e)
+                                              If barra.Buttons.IndexOf(e.Button) <> 0 Then Exit Sub
+                                              documento.PrintController = New StandardPrintController
+                                              documento.Print()
+                                          End Sub
+        Next
         visualizacao.ShowDialog(pForm)
     End Sub
 
