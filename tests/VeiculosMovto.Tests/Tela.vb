@@ -1,0 +1,123 @@
+Imports System.Reflection
+
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+
+''' <summary>
+''' Drives the screens as a user would: starts the program as Sub Main does, answers the modal
+''' windows (message boxes, dialogs) from a timer, presses keys on controls.
+''' </summary>
+Public Module Tela
+    Public ReadOnly Mensagens As New List(Of String)
+    Private ReadOnly passos As New Queue(Of Passo)
+    Private ReadOnly respondidas As New HashSet(Of Form)
+    Private WithEvents relogio As New Timer With {.Interval = 50}
+    Private iniciado As Boolean
+
+    Public Class Passo
+        Public Tipo As Type
+        Public Acao As Action(Of Form)
+    End Class
+
+    ''' <summary>
+    ''' The trip screen as the start creates it, shown, with the answers to give queued.
+    ''' </summary>
+    Function AbrirTela(Optional protocolo As Double = 0, Optional sub_protocolo As Double = 0) As frmMovtoVeiculo
+        If Not iniciado Then iniciado = modInicio.Iniciar()
+        Responder()
+        Dim tela As New frmMovtoVeiculo(protocolo, sub_protocolo)
+        tela.Show()
+        Return tela
+    End Function
+
+    ''' <summary>
+    ''' Answers the next message box with the button of that text.
+    ''' </summary>
+    Function Msg(botao As String) As Passo
+        Return New Passo With {.Acao = Sub(f) f.Controls.OfType(Of Button)().First(Function(b) b.Text = botao).PerformClick()}
+    End Function
+
+    ''' <summary>
+    ''' Acts on the next modal window of that type.
+    ''' </summary>
+    Function Em(Of T As Form)(acao As Action(Of T)) As Passo
+        Return New Passo With {.Tipo = GetType(T), .Acao = Sub(f) acao(CType(f, T))}
+    End Function
+
+    Sub Responder(ParamArray novos() As Passo)
+        Mensagens.Clear()
+        passos.Clear()
+        For Each p As Passo In novos
+            passos.Enqueue(p)
+        Next
+        relogio.Stop()
+        relogio.Start()
+    End Sub
+
+    Sub Respondido()
+        Assert.Empty(passos)
+    End Sub
+
+    Private Sub relogio_Tick(sender As Object, e As EventArgs) Handles relogio.Tick
+        For Each f As Form In Application.OpenForms.Cast(Of Form)().Reverse().ToArray()
+            If Not f.Visible OrElse respondidas.Contains(f) Then Continue For
+            Dim caixa As Boolean = f.GetType().Name = "MessageBoxForm"
+            If passos.Count = 0 Then
+                ' An unexpected message box is noted and closed, so no test waits forever on it.
+                If caixa Then
+                    respondidas.Add(f)
+                    Mensagens.Add(f.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(f))
+                    f.Controls.OfType(Of Button)().Last().PerformClick()
+                End If
+                Exit Sub
+            End If
+            Dim passo As Passo = passos.Peek()
+            If If(passo.Tipo Is Nothing, caixa, passo.Tipo.IsInstanceOfType(f)) Then
+                passos.Dequeue()
+                If caixa Then
+                    respondidas.Add(f)
+                    Mensagens.Add(f.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(f))
+                End If
+                passo.Acao(f)
+                Exit Sub
+            End If
+        Next
+    End Sub
+
+    ''' <summary>
+    ''' Presses a key on a control, as its KeyDown handlers see it.
+    ''' </summary>
+    Sub Tecla(controle As Control, tecla As Keys)
+        GetType(Control).GetMethod("OnKeyDown", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(controle, {New KeyEventArgs(tecla)})
+    End Sub
+
+    ''' <summary>
+    ''' Waits for the message loop, as the screen's modeless windows need.
+    ''' </summary>
+    Sub Esperar(Optional ms As Integer = 300)
+        Dim fim As Date = Now.AddMilliseconds(ms)
+        Do While Now < fim
+            Application.DoEvents()
+            Threading.Thread.Sleep(10)
+        Loop
+    End Sub
+
+    Function Valor(sql As String, ParamArray parametros() As Object) As Object
+        Return classMySQL.Comando(sql, parametros).ExecuteScalar()
+    End Function
+
+    ''' <summary>
+    ''' Saves a new trip through the screen: vehicle 2 (no crane), the first reason, today's times
+    ''' from 08:00 to 09:30 and km from the vehicle's to 50 more.
+    ''' </summary>
+    Function SalvarViagem(tela As frmMovtoVeiculo) As Integer
+        tela.LocalizarVeiculoID(2)
+        tela.cmbMotivoSaida.SelectedIndex = 0
+        tela.txtHoraSaida.Text = "08:00"
+        tela.txtHoraChegada.Text = "09:30"
+        tela.txtKmChegada.Text = CDbl(tela.txtKmSaida.Text) + 50
+        Responder(Msg("OK"))
+        tela.btSalvar.PerformClick()
+        Respondido()
+        Return CInt(tela.txtCodigoPrincipal.Text)
+    End Function
+End Module
