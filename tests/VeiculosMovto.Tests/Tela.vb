@@ -58,29 +58,25 @@ Public Module Tela
     End Sub
 
     Private Sub relogio_Tick(sender As Object, e As EventArgs) Handles relogio.Tick
-        For Each f As Form In Application.OpenForms.Cast(Of Form)().Reverse().ToArray()
-            If Not f.Visible OrElse respondidas.Contains(f) Then Continue For
-            Dim caixa As Boolean = f.GetType().Name = "MessageBoxForm"
-            If passos.Count = 0 Then
-                ' An unexpected message box is noted and closed, so no test waits forever on it.
-                If caixa Then
-                    respondidas.Add(f)
-                    Mensagens.Add(f.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(f))
-                    f.Controls.OfType(Of Button)().Last().PerformClick()
-                End If
-                Exit Sub
-            End If
-            Dim passo As Passo = passos.Peek()
-            If If(passo.Tipo Is Nothing, caixa, passo.Tipo.IsInstanceOfType(f)) Then
-                passos.Dequeue()
-                If caixa Then
-                    respondidas.Add(f)
-                    Mensagens.Add(f.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(f))
-                End If
-                passo.Acao(f)
-                Exit Sub
-            End If
-        Next
+        ' Only the topmost window is answered, and the answer runs from the message loop, so the
+        ' windows it opens in turn are answered too.
+        Dim f As Form = Application.OpenForms.Cast(Of Form)().LastOrDefault(Function(x) x.Visible)
+        If f Is Nothing OrElse respondidas.Contains(f) Then Exit Sub
+        Dim caixa As Boolean = f.GetType().Name = "MessageBoxForm"
+        Dim acao As Action(Of Form)
+        If passos.Count > 0 AndAlso If(passos.Peek().Tipo Is Nothing, caixa, passos.Peek().Tipo.IsInstanceOfType(f)) Then
+            acao = passos.Dequeue().Acao
+        ElseIf caixa And passos.Count = 0 Then
+            ' An unexpected message box is noted and closed, so no test waits forever on it.
+            acao = Sub(x) x.Controls.OfType(Of Button)().Last().PerformClick()
+        Else
+            Exit Sub
+        End If
+        If caixa Then
+            respondidas.Add(f)
+            Mensagens.Add(f.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(f))
+        End If
+        f.BeginInvoke(New MethodInvoker(Sub() acao(f)))
     End Sub
 
     ''' <summary>
