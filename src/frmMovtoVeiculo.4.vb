@@ -167,17 +167,13 @@ Partial Public Class frmMovtoVeiculo
     End Sub
 
     Private Sub lvOS_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles lvOS.SelectedIndexChanged
-        ' Columns: 0 link row id, 1 protocolo, 2 descrição, 3 sub_protocolo.
+        ' Columns: 0 link row id, 1 protocolo, 2 descrição, 3 sub_protocolo. The fields are not
+        ' cleared when the selection empties: SalvarOS still reads them after removing the edited row.
         If lvOS.SelectedItems.Count = 1 Then
             txtCodigoMovto_OS.Text = lvOS.SelectedItems(0).SubItems(0).Text
             txtProtocoloOS.Text = lvOS.SelectedItems(0).SubItems(1).Text
             txtDescricaoOS.Text = lvOS.SelectedItems(0).SubItems(2).Text
             txtSubProtocoloOS.Text = lvOS.SelectedItems(0).SubItems(3).Text
-        Else
-            txtCodigoMovto_OS.Clear()
-            txtProtocoloOS.Clear()
-            txtDescricaoOS.Clear()
-            txtSubProtocoloOS.Clear()
         End If
     End Sub
 

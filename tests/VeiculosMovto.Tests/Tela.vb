@@ -86,6 +86,10 @@ Public Module Tela
         GetType(Control).GetMethod("OnKeyDown", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(controle, {New KeyEventArgs(tecla)})
     End Sub
 
+    Sub DuploClique(controle As Control)
+        GetType(Control).GetMethod("OnDoubleClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(controle, {EventArgs.Empty})
+    End Sub
+
     ''' <summary>
     ''' Waits for the message loop, as the screen's modeless windows need.
     ''' </summary>
