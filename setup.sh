@@ -12,5 +12,6 @@ service mariadb restart
 mysql < db/schema.sql
 mysql < db/dados.sql
 service cups start
+for i in $(seq 30); do lpstat -r > /dev/null 2>&1 && break; sleep 1; done
 lpadmin -p PDF -v cups-pdf:/ -E -m lsb/usr/cups-pdf/CUPS-PDF_noopt.ppd 2> /dev/null
 lpadmin -d PDF
