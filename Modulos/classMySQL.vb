@@ -30,8 +30,7 @@ Public Class classMySQL
             rs.Open(sql, conexao)
             Return True
         Catch ex As Exception
-            MsgBox(ex.Message & vbNewLine & vbNewLine & sql, MsgBoxStyle.Critical, "Erro")
-            Return False
+            Return MostrarErro(ex, sql)
         End Try
     End Function
 
@@ -44,9 +43,16 @@ Public Class classMySQL
             End Using
             Return True
         Catch ex As Exception
-            MsgBox(ex.Message & vbNewLine & vbNewLine & sql, MsgBoxStyle.Critical, "Erro")
-            Return False
+            Return MostrarErro(ex, sql)
         End Try
+    End Function
+
+    ''' <summary>
+    ''' Mostra ao usuário o erro do comando e devolve False.
+    ''' </summary>
+    Private Shared Function MostrarErro(ByVal ex As Exception, ByVal sql As String) As Boolean
+        MsgBox(ex.Message & vbNewLine & vbNewLine & sql, MsgBoxStyle.Critical, "Erro")
+        Return False
     End Function
 
     Public Shared Function GetLastInsertID(ByVal tabela As String) As Long
