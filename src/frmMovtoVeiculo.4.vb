@@ -168,7 +168,8 @@ Partial Public Class frmMovtoVeiculo
 
     Private Sub lvOS_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles lvOS.SelectedIndexChanged
         ' Columns: 0 link row id, 1 protocolo, 2 descrição, 3 sub_protocolo. The fields are not
-        ' cleared when the selection empties: SalvarOS still reads them after removing the edited row.
+        ' cleared when the selection empties (Mono raises this event when SalvarOS removes the edited
+        ' row, before it reads the fields again).
         If lvOS.SelectedItems.Count = 1 Then
             txtCodigoMovto_OS.Text = lvOS.SelectedItems(0).SubItems(0).Text
             txtProtocoloOS.Text = lvOS.SelectedItems(0).SubItems(1).Text

@@ -221,17 +221,14 @@ Partial Public Class frmMovtoVeiculo_old
 
     Private Sub lvOS_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles lvOS.SelectedIndexChanged
         ' The column layout is 0 protocol, 1 sub-protocol, 2 description and 3 link record id. The
-        ' boxes are filled in a different order than the columns.
+        ' boxes are filled in a different order than the columns. They are not cleared when the
+        ' selection empties (Mono raises this event when SalvarOS removes the edited row, before it
+        ' reads the boxes again).
         If lvOS.SelectedItems.Count = 1 Then
             txtProtocolo.Text = lvOS.SelectedItems(0).SubItems(0).Text
             txtSubProtocolo.Text = lvOS.SelectedItems(0).SubItems(1).Text
             txtCodigoMovto_OS.Text = lvOS.SelectedItems(0).SubItems(3).Text
             txtDescricaoOS.Text = lvOS.SelectedItems(0).SubItems(2).Text
-        Else
-            txtProtocolo.Clear()
-            txtSubProtocolo.Clear()
-            txtCodigoMovto_OS.Clear()
-            txtDescricaoOS.Clear()
         End If
     End Sub
 

@@ -76,7 +76,7 @@ Public Class TelaAntigaTests
     End Sub
 
     <Fact>
-    Sub OS_vinculada_e_removida_pelo_seu_proprio_registro()
+    Sub OS_vinculada_editada_e_removida_pelo_seu_proprio_registro()
         Dim id As Integer = ViagemComMotoristaEOrdem()
         Dim tela As frmMovtoVeiculo_old = Abrir(id)
         tela.txtDescricao.Text = "Viagem ao centro"
@@ -86,7 +86,13 @@ Public Class TelaAntigaTests
         Dim vinculo As Long = Valor("select id from veiculos.movto_veiculo_os where id_movto_veiculo=@id and protocolo=1002", "@id", id)
         Assert.Equal(vinculo.ToString, tela.lvOS.Items(1).SubItems(3).Text)
 
-        tela.lvOS.Items(1).Selected = True
+        tela.lvOS.Items(0).Selected = True
+        tela.txtDescricaoOS.Text = "POSTE SUBSTITUÍDO"
+        tela.Button5.PerformClick()
+        Assert.Equal("POSTE SUBSTITUÍDO", Valor("select descricao from veiculos.movto_veiculo_os where id_movto_veiculo=@id and protocolo=1001", "@id", id))
+        Assert.Equal({"1002", "1001"}, tela.lvOS.Items.Cast(Of ListViewItem)().Select(Function(i) i.Text))
+
+        tela.lvOS.Items(0).Selected = True
         Responder(Msg("Yes"), Msg("OK"))
         tela.Button4.PerformClick()
         Respondido()
