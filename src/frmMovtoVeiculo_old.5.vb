@@ -150,7 +150,7 @@ Partial Public Class frmMovtoVeiculo_old
 
     Sub LocalizarOSLinkCenter(ByVal id As Double, ByVal id_sub As Double)
         Dim sql As String
-        sql = "select nome from " & bd_linkcenter & ".os where id=" & id
+        sql = "select nome from " & bd_linkcenter & ".os where id=" & id & " and id_sub=" & id_sub
 
 
         Dim rst As New ADODB.Recordset

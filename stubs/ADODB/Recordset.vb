@@ -17,6 +17,11 @@ Public Class Recordset
             While leitor.Read()
                 Dim valores(leitor.FieldCount - 1) As Object
                 leitor.GetValues(valores)
+                ' A zero date ('0000-00-00') reads as Null, as the Recordset over MySQL hands it over:
+                ' MySqlConnector's ConvertZeroDateTime gives it as Date.MinValue.
+                For i As Integer = 0 To valores.Length - 1
+                    If TypeOf valores(i) Is Date AndAlso CDate(valores(i)) = Date.MinValue Then valores(i) = DBNull.Value
+                Next
                 linhas.Add(valores)
             End While
         End Using

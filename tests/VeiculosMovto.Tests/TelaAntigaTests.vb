@@ -54,6 +54,16 @@ Public Class TelaAntigaTests
     End Sub
 
     <Fact>
+    Sub OS_localizada_pelo_protocolo_e_pelo_sub_protocolo()
+        AbrirTela().Close()
+        Dim tela As frmMovtoVeiculo_old = Abrir(0)
+        tela.LocalizarOSLinkCenter(1002, 2)
+        Assert.Equal("2", tela.txtSubProtocolo.Text)
+        Assert.Equal("FALTA DE ENERGIA - CENTRO (RETORNO)", tela.txtDescricaoOS.Text)
+        tela.Close()
+    End Sub
+
+    <Fact>
     Sub Salvar_com_OS_grava_o_historico_e_o_fim_no_banco_das_ordens()
         AbrirTela().Close()
         Dim tela As frmMovtoVeiculo_old = Abrir(0, "1002", "1")

@@ -145,6 +145,16 @@ Public Class TelaMovtoTests
     End Sub
 
     <Fact>
+    Sub Ordem_com_ACOC_nunca_emitido_data_zero_e_aceita()
+        Dim tela As frmMovtoVeiculo = AbrirTela()
+        tela.LocalizarOrdem(3)
+        Assert.Empty(Mensagens)
+        Assert.Equal("ODD-0303", tela.txtOrdem.Text)
+        Assert.Equal("00003", tela.txtCodigoOrdem.Text)
+        tela.Close()
+    End Sub
+
+    <Fact>
     Sub Fechar_com_descricao_alterada_pergunta_e_registra_no_historico()
         Dim tela As frmMovtoVeiculo = AbrirTela()
         Dim id As Integer = SalvarViagem(tela)
