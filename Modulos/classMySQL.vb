@@ -35,15 +35,22 @@ Public Class classMySQL
     End Function
 
     Public Shared Function Executar(ByVal sql As String, Optional ByVal pOpcao1 As Boolean = True, Optional ByVal pOpcao2 As Boolean = True, Optional ByRef qtdeRegistros As Integer = 0) As Boolean
+        Return Executar(Comando(sql), qtdeRegistros)
+    End Function
+
+    ''' <summary>
+    ''' Executa o comando (o de Comando, com seus parâmetros); um erro é mostrado e devolve False.
+    ''' </summary>
+    Public Shared Function Executar(ByVal cmd As MySqlCommand, Optional ByRef qtdeRegistros As Integer = 0) As Boolean
         Try
-            Using cmd As New MySqlCommand(sql, conexao)
-                qtdeRegistros = cmd.ExecuteNonQuery()
-                Dim insert As Match = Regex.Match(sql, "^\s*insert\s+(?:into\s+)?([\w`.]+)", RegexOptions.IgnoreCase)
-                If insert.Success Then ultimosIds(insert.Groups(1).Value.Replace("`", "")) = cmd.LastInsertedId
-            End Using
+            qtdeRegistros = cmd.ExecuteNonQuery()
+            Dim insert As Match = Regex.Match(cmd.CommandText, "^\s*insert\s+(?:into\s+)?([\w`.]+)", RegexOptions.IgnoreCase)
+            If insert.Success Then ultimosIds(insert.Groups(1).Value.Replace("`", "")) = cmd.LastInsertedId
             Return True
         Catch ex As Exception
-            Return MostrarErro(ex, sql)
+            Return MostrarErro(ex, cmd.CommandText)
+        Finally
+            cmd.Dispose()
         End Try
     End Function
 

@@ -838,6 +838,7 @@ Partial Class frmMovtoVeiculo
         '
         'txtCodigoPrincipalColaborador
         '
+        Me.txtCodigoPrincipalColaborador.AccessibleDescription = "Colaborador"
         Me.txtCodigoPrincipalColaborador.Enabled = False
         Me.txtCodigoPrincipalColaborador.Location = New System.Drawing.Point(170, 0)
         Me.txtCodigoPrincipalColaborador.Name = "txtCodigoPrincipalColaborador"

@@ -34,10 +34,11 @@ Partial Public Class frmMovtoVeiculo
                     End If
                 End If
                 txtCodigoOrdem.Text = Format(id, "00000")
-                txtOrdem.Text = rs("cod_ordem").Value
-                txtSubOrdem.Text = rs("sub_ordem").Value
-                txtDescricaoOrdem.Text = rs("descricao").Value
-                txtTipoOrdem.Text = rs("modelo_ordem").Value
+                ' Concatenating "" turns a Null column into an empty string.
+                txtOrdem.Text = rs("cod_ordem").Value & ""
+                txtSubOrdem.Text = rs("sub_ordem").Value & ""
+                txtDescricaoOrdem.Text = rs("descricao").Value & ""
+                txtTipoOrdem.Text = rs("modelo_ordem").Value & ""
 
                 ' Only ODI orders let the user set the ODD flag.
                 If txtTipoOrdem.Text = "ODI" Then chkODD.Visible = True

@@ -86,9 +86,9 @@ Partial Public Class frmMovtoVeiculo
 
         End If
 
-        If txtKmChegada.Text.Length > 0 Then
-            ' Arrival mileage must be strictly greater than departure mileage, and both are parsed
-            ' with the current culture.
+        If txtKmChegada.Text.Length > 0 And txtKmSaida.Text.Length > 0 Then
+            ' When both are given, arrival mileage must be strictly greater than departure
+            ' mileage, and both are parsed with the current culture.
             If Convert.ToDouble(txtKmChegada.Text) < Convert.ToDouble(txtKmSaida.Text) Then
                 MsgBox("A KM de chegada é menor que a de saída." & vbNewLine & "Por favor verifique antes de continuar.", MsgBoxStyle.Exclamation, "Inconsistência")
                 txtKmChegada.Focus()
@@ -187,7 +187,9 @@ Partial Public Class frmMovtoVeiculo
         '*para ver se o usuário não está tentando salvar
         '*o docuento com uma data anterior ao mês que já está
         '*com o faturamento encerrado
-        Call Executar(sSQL, True, True, qtdeRegistros)
+        ' A failed statement has shown its error: nothing is read back, written to the history or
+        ' reported as saved.
+        If Not Executar(sSQL, True, True, qtdeRegistros) Then Exit Sub
         If txtCodigoPrincipal.Text.Length <= 0 Then
             ' The new key must be set before the history calls, which both read
             ' txtCodigoPrincipal. It is padded to five digits, so 42 becomes 00042.
@@ -239,26 +241,27 @@ Partial Public Class frmMovtoVeiculo
                     sSQL &= "historico='" & EscaparSQL(historico) & "',"
                     sSQL &= "data='" & Format(Now, "yyyy-MM-dd HH:mm:ss") & "',"
                     ' If no os row matches, each subquery yields NULL for its column.
-                    sSQL &= "id_uc=(select id_uc from os where id=" & rs.Fields("id").Value & " and id_sub=" & rs.Fields("id_sub").Value & "),"
-                    sSQL &= "id_consumidor=(select id_consumidor from os where id=" & rs.Fields("id").Value & " and id_sub=" & rs.Fields("id_sub").Value & "),"
-                    sSQL &= "id_reclamante=(select id_reclamante from os where id=" & rs.Fields("id").Value & " and id_sub=" & rs.Fields("id_sub").Value & "),"
-                    sSQL &= "id_atendimento=" & rs.Fields("id").Value & ","
-                    sSQL &= "id_sub=" & rs.Fields("id_sub").Value & ","
+                    sSQL &= "id_uc=(select id_uc from os where id=@id and id_sub=@id_sub),"
+                    sSQL &= "id_consumidor=(select id_consumidor from os where id=@id and id_sub=@id_sub),"
+                    sSQL &= "id_reclamante=(select id_reclamante from os where id=@id and id_sub=@id_sub),"
+                    sSQL &= "id_atendimento=@id,"
+                    sSQL &= "id_sub=@id_sub,"
                     sSQL &= "id_usuario=" & usuario.id & ","
                     sSQL &= "data_hora_usuario='" & Format(Now, "yyyy-MM-dd HH:mm:ss") & "'"
-                    Call Executar(sSQL, True, True, qtdeRegistros)
+                    ' The protocol and sub-protocol stored with the trip go as parameters.
+                    Call Executar(Comando(sSQL, "@id", rs.Fields("id").Value, "@id_sub", rs.Fields("id_sub").Value), qtdeRegistros)
                     txtHoraSaida.TextMaskFormat = MaskFormat.ExcludePromptAndLiterals
                     If txtHoraSaida.Text.Length > 0 Then
                         txtHoraSaida.TextMaskFormat = MaskFormat.IncludeLiterals
                         ' The departure date with the typed departure time, as Salvar writes it.
-                        Call Executar("update os set data_atend_alocacao='" & Format(Convert.ToDateTime(Format(txtData.Value, "yyyy-MM-dd") & " " & txtHoraSaida.Text), "yyyy-MM-dd HH:mm:ss") & "' where id=" & rs.Fields("id").Value & " and id_sub=" & rs.Fields("id_sub").Value, True, True, qtdeRegistros)
+                        Call Executar(Comando("update os set data_atend_alocacao='" & Format(Convert.ToDateTime(Format(txtData.Value, "yyyy-MM-dd") & " " & txtHoraSaida.Text), "yyyy-MM-dd HH:mm:ss") & "' where id=@id and id_sub=@id_sub", "@id", rs.Fields("id").Value, "@id_sub", rs.Fields("id_sub").Value), qtdeRegistros)
                     End If
                     If txtKmSaida.Text.Length > 0 Then sSQL &= "km_saida=" & NumeroSQL(Replace(Replace(txtKmSaida.Text, ".", ""), ",", ".")) & ","
                     txtHoraChegada.TextMaskFormat = MaskFormat.ExcludePromptAndLiterals
                     If txtHoraChegada.Text.Length > 0 Then
                         txtHoraChegada.TextMaskFormat = MaskFormat.IncludeLiterals
                         ' The arrival date with the typed arrival time.
-                        Call Executar("update os set data_atend_fim='" & Format(Convert.ToDateTime(Format(dtpDataChegada.Value, "yyyy-MM-dd") & " " & txtHoraChegada.Text), "yyyy-MM-dd HH:mm:ss") & "' where id=" & rs.Fields("id").Value & " and id_sub=" & rs.Fields("id_sub").Value, True, True, qtdeRegistros)
+                        Call Executar(Comando("update os set data_atend_fim='" & Format(Convert.ToDateTime(Format(dtpDataChegada.Value, "yyyy-MM-dd") & " " & txtHoraChegada.Text), "yyyy-MM-dd HH:mm:ss") & "' where id=@id and id_sub=@id_sub", "@id", rs.Fields("id").Value, "@id_sub", rs.Fields("id_sub").Value), qtdeRegistros)
                     End If
                     '--------------------------------------------------------------------------------------------------------------------
                     rs.MoveNext()
@@ -266,6 +269,7 @@ Partial Public Class frmMovtoVeiculo
                 End While
 
             End If
+            rs.Close()
 
         End If
 
@@ -284,8 +288,10 @@ Partial Public Class frmMovtoVeiculo
 
         End If
 
+        ' The driver must have been located, which fills its internal code.
         Dim vMensagem As String = TestarCampos(New Control() {txtCodigoPrincipal,
-                                                              txtCodigoColaborador})
+                                                              txtCodigoColaborador,
+                                                              txtCodigoPrincipalColaborador})
         If vMensagem.Length > 0 Then
             MsgBox(vMensagem, MsgBoxStyle.Exclamation, "Informação requerida")
             Exit Sub
@@ -314,7 +320,7 @@ Partial Public Class frmMovtoVeiculo
         If txtCodigoPrincipalColaborador.Text.Length > 0 Then
             sSQL2 = "insert " & strBD_Veiculos & ".movto_veiculo_det set "
             sSQL2 = sSQL2 & "id_movto_veiculo=" & NumeroSQL(txtCodigoPrincipal.Text) & ", "
-            sSQL2 = sSQL2 & "id_colaborador=" & NumeroSQL(txtCodigoColaborador.Text) & ", "    'codigo do colaborador (motorista) no LC
+            sSQL2 = sSQL2 & "id_colaborador=" & NumeroSQL(txtCodigoPrincipalColaborador.Text) & ", "    'codigo do colaborador (motorista) no LC
             sSQL2 = sSQL2 & "nome_colaborador='" & EscaparSQL(txtNomeColaborador.Text) & "', "        'nome do colaborador (motorista) no LC
             sSQL2 = sSQL2 & "id_usuario=" & usuario.id & ", "        'codigo do usuario logado no EVLANEX
             sSQL2 = sSQL2 & "nome_usuario='" & EscaparSQL(usuario.nome) & "', "        'nome do usuario logado no EVLANEX

@@ -83,6 +83,7 @@ Partial Public Class frmMovtoVeiculo
                     rst.MoveNext()
                 Loop
             End If
+            rst.Close()
         End If
 
     End Sub
@@ -147,9 +148,8 @@ Partial Public Class frmMovtoVeiculo
 
         If Executar(sSQL) Then
             LimparForm(Me)
+            AddHistorico(id, "INUTILIZADO/CANCELADO")
         End If
-
-        AddHistorico(id, "INUTILIZADO/CANCELADO")
 
     End Sub
 
@@ -224,6 +224,7 @@ Partial Public Class frmMovtoVeiculo
 
 
             End If
+            rst.Close()
         End If
         ' Focus returns to the code field with its text selected, ready for the next lookup.
         txtCodigoVeiculo.Select()
@@ -265,6 +266,7 @@ Partial Public Class frmMovtoVeiculo
                     txtMunckInicio.Clear()
                 End If
             End If
+            rst.Close()
         End If
         txtIndicativo.Select()
         txtIndicativo.SelectAll()

@@ -19,12 +19,13 @@ Partial Public Class frmMovtoVeiculo_old
         sql = sql & "where id_ordem=" & id
         If classMySQL.Consultar(sql, rs, True, True) Then
             If rs.RecordCount > 0 Then
-                ' Codes are shown zero-padded to five digits, e.g. 42 becomes "00042".
+                ' Codes are shown zero-padded to five digits, e.g. 42 becomes "00042". Concatenating
+                ' "" turns a Null column into an empty string.
                 txtCodigoOrdem.Text = Format(id, "00000")
-                txtOrdem.Text = rs.Fields("cod_ordem").Value
-                txtSubOrdem.Text = rs.Fields("sub_ordem").Value
-                txtDescricaoOrdem.Text = rs.Fields("descricao").Value
-                txtTipoOrdem.Text = rs.Fields("modelo_ordem").Value
+                txtOrdem.Text = rs.Fields("cod_ordem").Value & ""
+                txtSubOrdem.Text = rs.Fields("sub_ordem").Value & ""
+                txtDescricaoOrdem.Text = rs.Fields("descricao").Value & ""
+                txtTipoOrdem.Text = rs.Fields("modelo_ordem").Value & ""
                 ' Only ODI orders expose the ODD checkbox. It starts unchecked for a newly picked
                 ' order.
                 If txtTipoOrdem.Text = "ODI" Then

@@ -85,9 +85,9 @@ Partial Public Class frmMovtoVeiculo_old
             Exit Sub
         End If
 
-        ' The odometer is checked only when an arrival reading is given. Arrival must be strictly
+        ' The odometer is checked only when both readings are given. Arrival must be strictly
         ' greater than departure.
-        If txtKmChegada.Text.Length > 0 Then
+        If txtKmChegada.Text.Length > 0 And txtKmSaida.Text.Length > 0 Then
             If Convert.ToDouble(txtKmChegada.Text) < Convert.ToDouble(txtKmSaida.Text) Then
                 MsgBox("A KM de chegada é menor que a de saída." & vbNewLine & "Por favor verifique antes de continuar.", MsgBoxStyle.Exclamation, "Inconsistência")
                 txtKmChegada.Focus()
@@ -176,7 +176,8 @@ Partial Public Class frmMovtoVeiculo_old
             sql = sql & " where id=" & NumeroSql(txtCodigoPrincipal.Text)
         End If
 
-        Executar(sql)
+        ' A failed statement has shown its error, and nothing is saved.
+        If Not Executar(sql) Then Exit Sub
 
         If txtCodigoPrincipal.Text.Length <= 0 Then
             ' The new id is read right after the insert. It is shown zero-padded, so 42 becomes
@@ -257,19 +258,21 @@ Partial Public Class frmMovtoVeiculo_old
                     sql = "insert into " & bd_linkcenter & ".os_historico set "
                     sql = sql & "historico='" & EscaparSql(historico) & "',"
                     sql = sql & "data='" & Format(Now, "yyyy-MM-dd HH:mm:ss") & "',"
-                    sql = sql & "id_uc=(select id_uc from " & bd_linkcenter & ".os where id=" & rc.Fields("id").Value & " and id_sub=" & rc.Fields("id_sub").Value & "),"
-                    sql = sql & "id_consumidor=(select id_consumidor from " & bd_linkcenter & ".os where id=" & rc.Fields("id").Value & " and id_sub=" & rc.Fields("id_sub").Value & "),"
-                    sql = sql & "id_reclamante=(select id_reclamante from " & bd_linkcenter & ".os where id=" & rc.Fields("id").Value & " and id_sub=" & rc.Fields("id_sub").Value & "),"
-                    sql = sql & "id_atendimento=" & rc.Fields("id").Value & ","
-                    sql = sql & "id_sub=" & rc.Fields("id_sub").Value & ","
+                    sql = sql & "id_uc=(select id_uc from " & bd_linkcenter & ".os where id=@id and id_sub=@id_sub),"
+                    sql = sql & "id_consumidor=(select id_consumidor from " & bd_linkcenter & ".os where id=@id and id_sub=@id_sub),"
+                    sql = sql & "id_reclamante=(select id_reclamante from " & bd_linkcenter & ".os where id=@id and id_sub=@id_sub),"
+                    sql = sql & "id_atendimento=@id,"
+                    sql = sql & "id_sub=@id_sub,"
                     sql = sql & "id_usuario=" & usuario.id & ","
                     sql = sql & "data_hora_usuario='" & Format(Now(), "yyyy-MM-dd HH:mm:ss") & "'"
 
-                    Executar(sql)
+                    ' The protocol and sub-protocol stored with the trip go as parameters.
+                    Executar(Comando(sql, "@id", rc.Fields("id").Value, "@id_sub", rc.Fields("id_sub").Value))
 
                     rc.MoveNext()
                 Loop
             End If
+            rc.Close()
         End If
     End Sub
 
@@ -288,9 +291,11 @@ Partial Public Class frmMovtoVeiculo_old
             Salvar(False)
         End If
 
-        Dim ctrls(1) As Control
+        ' The colaborador must have been located, which fills its internal key.
+        Dim ctrls(2) As Control
         ctrls(0) = txtCodigoPrincipal
         ctrls(1) = txtCodigoColaborador
+        ctrls(2) = txtCodigoPrincipalColaborador
 
         Dim fail As String = TestarCampos(ctrls)
 
@@ -315,12 +320,12 @@ Partial Public Class frmMovtoVeiculo_old
 
         Dim sql As String = ""
 
-        ' The insert runs only when a colaborador key is set. History and the list row are still
-        ' added afterwards.
+        ' The insert runs only when a colaborador key is set, and stores that key, which the list
+        ' row and the delete above use too.
         If txtCodigoPrincipalColaborador.Text.Length > 0 Then
             sql = "insert into " & bd_veiculos & ".movto_veiculo_det set "
             sql = sql & "id_movto_veiculo=" & NumeroSql(txtCodigoPrincipal.Text) & ", "
-            sql = sql & "id_colaborador=" & NumeroSql(txtCodigoColaborador.Text) & ", "
+            sql = sql & "id_colaborador=" & NumeroSql(txtCodigoPrincipalColaborador.Text) & ", "
             sql = sql & "nome_colaborador='" & EscaparSql(txtNomeColaborador.Text) & "', "
             sql = sql & "id_usuario=" & usuario.id & ", "
             sql = sql & "nome_usuario='" & EscaparSql(usuario.nome) & "', "

@@ -45,15 +45,16 @@ Partial Public Class frmMovtoVeiculo_old
     End Sub
 
     Private Sub lv_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles lvColaboradores.SelectedIndexChanged
-        ' The boxes are filled only when exactly one row is selected. Zero or several selected
-        ' rows clear them, so they never show one row out of many.
+        ' The boxes are filled only when exactly one row is selected. Several selected rows clear
+        ' them, so they never show one row out of many. An emptied selection keeps them, as
+        ' SalvarColaborador removes the row of the member it adds again and reads them after.
         If lvColaboradores.SelectedItems.Count = 1 Then
             ' Column 0 holds the crew member's id, which fills both the key box and the code box.
             txtCodigoPrincipalColaborador.Text = lvColaboradores.SelectedItems(0).SubItems(0).Text
 
             txtCodigoColaborador.Text = lvColaboradores.SelectedItems(0).SubItems(0).Text
             txtNomeColaborador.Text = lvColaboradores.SelectedItems(0).SubItems(1).Text
-        Else
+        ElseIf lvColaboradores.SelectedItems.Count > 1 Then
             txtCodigoPrincipalColaborador.Clear()
 
             txtCodigoColaborador.Clear()

@@ -5,7 +5,7 @@ Imports Modulos.classPrincipal
 Module modLocal
 	Public intIdEmpresa As Integer
 	Public senha_admin As String = "<SENHA_ADMIN>"
-	Public senha_nss As String = "nss" & Now.Year & "*"
+	Public senha_nss As String = System.Configuration.ConfigurationManager.AppSettings("senha_nss") & ""
 	Public nomeSistema As String = "Veículos.NET"
 	
 	Function GetProxyStatus() As Boolean
@@ -144,7 +144,8 @@ Module modLocal
 		Dim ls_sql As String = ""
 		
 		lrs_aux = New Recordset
-		' If the query fails or returns no row, the period stays 000000 and no order is blocked.
+		' If the query fails, returns no row or lacks either parameter, the period stays 000000 and no
+		' order is blocked.
 		nMesContabil = 0
 		nAnoContabil = 0
 		
@@ -153,7 +154,7 @@ Module modLocal
 		ls_sql += "  (SELECT `valor` FROM `" & Replace(pBdVida, "`", "``") & "`.`configuracao` WHERE `parametro` = 'ano_contabil') AS `ano_contabil` "
 		
 		If Consultar(ls_sql, lrs_aux, True, True) Then
-			If lrs_aux.RecordCount > 0 Then
+			If lrs_aux.RecordCount > 0 AndAlso Not IsDBNull(lrs_aux.Fields("mes_contabil").Value) AndAlso Not IsDBNull(lrs_aux.Fields("ano_contabil").Value) Then
 				nMesContabil = lrs_aux.Fields("mes_contabil").Value
 				nAnoContabil = lrs_aux.Fields("ano_contabil").Value
 			End If

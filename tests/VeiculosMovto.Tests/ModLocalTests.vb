@@ -64,6 +64,12 @@ Public Class ModLocalTests
         Assert.True(OrdemBloqueada(New Date(2026, 11, 30), strBD_Vida))
         Assert.False(OrdemBloqueada(New Date(2026, 12, 1), strBD_Vida))
         Assert.False(OrdemBloqueada(New Date(2027, 1, 15), strBD_Vida))
+        Try
+            Valor("delete from vida.configuracao where parametro='mes_contabil'")
+            Assert.False(OrdemBloqueada(New Date(2026, 11, 30), strBD_Vida))
+        Finally
+            Valor("insert into vida.configuracao values ('mes_contabil', '12')")
+        End Try
     End Sub
 
 End Class

@@ -86,6 +86,58 @@ Public Class TelaAntigaTests
     End Sub
 
     <Fact>
+    Sub Salvar_sem_km_de_saida_grava_e_o_que_o_banco_recusa_nao_e_dado_como_salvo()
+        AbrirTela().Close()
+        Dim tela As frmMovtoVeiculo_old = Abrir(0)
+        tela.LocalizarVeiculoID(3)
+        tela.cmbMotivoSaida.SelectedIndex = 0
+        tela.txtKmSaida.Text = ""
+        tela.txtKmChegada.Text = "150"
+        Responder(Msg("OK"))
+        tela.btSalvar.PerformClick()
+        Respondido()
+        Assert.Equal({"Registro salvo com sucesso."}, Mensagens)
+        Assert.Equal(150.0, CDbl(Valor("select km_chegada from veiculos.movto_veiculo where id=@id", "@id", CInt(tela.txtCodigoPrincipal.Text))))
+        tela.Close()
+
+        tela = Abrir(0)
+        tela.LocalizarVeiculoID(3)
+        tela.cmbMotivoSaida.SelectedIndex = 0
+        tela.txtIndicativo.Text = "INDICATIVO-COM-MAIS-DE-VINTE"
+        Try
+            Valor("set session sql_mode='STRICT_ALL_TABLES'")
+            Responder(Msg("OK"))
+            tela.btSalvar.PerformClick()
+            Respondido()
+        Finally
+            Valor("set session sql_mode=@@global.sql_mode")
+        End Try
+        Assert.Single(Mensagens)
+        Assert.Contains("Data too long", Mensagens(0))
+        Assert.Equal("", tela.txtCodigoPrincipal.Text)
+        tela.Close()
+    End Sub
+
+    <Fact>
+    Sub Colaborador_nao_localizado_e_pedido_e_o_selecionado_e_incluido_de_novo()
+        Dim id As Integer = ViagemComMotoristaEOrdem()
+        Dim tela As frmMovtoVeiculo_old = Abrir(id)
+        tela.TabControl1.SelectedTab = tela.TabPage2
+        tela.txtCodigoColaborador.Text = "2"
+        Responder(Msg("OK"))
+        tela.btAdd.PerformClick()
+        Respondido()
+        Assert.Contains("- Colaborador", Mensagens(0))
+        Assert.Equal(0L, Valor("select count(*) from veiculos.movto_veiculo_historico where id_movto_veiculo=@id and historico like 'INCLUSÃO DE COLABORADOR ()'", "@id", id))
+
+        tela.lvColaboradores.Items(0).Selected = True
+        tela.btAdd.PerformClick()
+        Assert.Equal(3, Valor("select id_colaborador from veiculos.movto_veiculo_det where id_movto_veiculo=@id", "@id", id))
+        Assert.Equal("00003", tela.lvColaboradores.Items.Cast(Of ListViewItem)().Single().Text)
+        tela.Close()
+    End Sub
+
+    <Fact>
     Sub OS_vinculada_editada_e_removida_pelo_seu_proprio_registro()
         Dim id As Integer = ViagemComMotoristaEOrdem()
         Dim tela As frmMovtoVeiculo_old = Abrir(id)

@@ -75,6 +75,60 @@ Public Class TelaMovtoTests
     End Sub
 
     <Fact>
+    Sub Salvar_sem_km_de_saida_grava_e_o_que_o_banco_recusa_nao_e_dado_como_salvo()
+        Dim tela As frmMovtoVeiculo = AbrirTela()
+        tela.LocalizarVeiculoID(2)
+        tela.cmbMotivoSaida.SelectedIndex = 0
+        tela.txtKmSaida.Text = ""
+        tela.txtKmChegada.Text = "150"
+        Responder(Msg("OK"))
+        tela.btSalvar.PerformClick()
+        Respondido()
+        Assert.Equal({"Registro salvo com sucesso."}, Mensagens)
+        Assert.Equal(150.0, CDbl(Valor("select km_chegada from veiculos.movto_veiculo where id=@id", "@id", CInt(tela.txtCodigoPrincipal.Text))))
+
+        tela.Close()
+        tela = AbrirTela()
+        tela.LocalizarVeiculoID(2)
+        tela.cmbMotivoSaida.SelectedIndex = 0
+        tela.txtIndicativo.Text = "INDICATIVO-COM-MAIS-DE-VINTE"
+        Try
+            Valor("set session sql_mode='STRICT_ALL_TABLES'")
+            Responder(Msg("OK"))
+            tela.btSalvar.PerformClick()
+            Respondido()
+        Finally
+            Valor("set session sql_mode=@@global.sql_mode")
+        End Try
+        Assert.Single(Mensagens)
+        Assert.Contains("Data too long", Mensagens(0))
+        Assert.Equal("", tela.txtCodigoPrincipal.Text)
+        tela.Close()
+    End Sub
+
+    <Fact>
+    Sub Colaborador_nao_localizado_e_pedido_e_o_repetido_fica_com_o_localizado()
+        Dim tela As frmMovtoVeiculo = AbrirTela()
+        Dim id As Integer = SalvarViagem(tela)
+        tela.TabControl1.SelectedTab = tela.TabPage2
+        tela.txtCodigoColaborador.Text = "2"
+        Responder(Msg("OK"))
+        tela.btAdd.PerformClick()
+        Respondido()
+        Assert.Contains("- Colaborador", Mensagens(0))
+        Assert.Equal(0L, Valor("select count(*) from veiculos.movto_veiculo_historico where id_movto_veiculo=@id and historico like 'INCLUSÃO DE COLABORADOR%'", "@id", id))
+
+        Tecla(tela.txtCodigoColaborador, Keys.Enter)
+        tela.btAdd.PerformClick()
+        tela.lvColaboradores.Items(0).Selected = True
+        tela.txtCodigoColaborador.Text = "3"
+        tela.btAdd.PerformClick()
+        Assert.Equal(2, Valor("select id_colaborador from veiculos.movto_veiculo_det where id_movto_veiculo=@id", "@id", id))
+        Assert.Equal("00002", tela.lvColaboradores.Items.Cast(Of ListViewItem)().Single().Text)
+        tela.Close()
+    End Sub
+
+    <Fact>
     Sub Colaborador_e_incluido_e_excluido_com_historico()
         Dim tela As frmMovtoVeiculo = AbrirTela()
         Dim id As Integer = SalvarViagem(tela)
@@ -152,6 +206,25 @@ Public Class TelaMovtoTests
         Assert.Equal("ODD-0303", tela.txtOrdem.Text)
         Assert.Equal("00003", tela.txtCodigoOrdem.Text)
         tela.Close()
+    End Sub
+
+    <Fact>
+    Sub Ordem_sem_subordem_e_aceita_nas_duas_telas()
+        Dim tela As frmMovtoVeiculo = AbrirTela()
+        Dim antiga As New frmMovtoVeiculo_old("", strBD_Veiculos, strBD_Vida, 0)
+        Try
+            Valor("insert into vida.cad_ordem (id_ordem, cod_ordem, sub_ordem, descricao, modelo_ordem) values (9, 'ODS-0909', null, 'RAMAL NOVO', 'ODS')")
+            tela.LocalizarOrdem(9)
+            antiga.LocalizarOrdem(9)
+        Finally
+            Valor("delete from vida.cad_ordem where id_ordem=9")
+        End Try
+        Assert.Equal("ODS-0909", tela.txtOrdem.Text)
+        Assert.Equal("", tela.txtSubOrdem.Text)
+        Assert.Equal("ODS-0909", antiga.txtOrdem.Text)
+        Assert.Equal("", antiga.txtSubOrdem.Text)
+        tela.Close()
+        antiga.Dispose()
     End Sub
 
     <Fact>
