@@ -101,6 +101,23 @@ Public Module Tela
         Loop
     End Sub
 
+    ''' <summary>
+    ''' Clicks Salvar while the database refuses text too long for its column (strict mode): the
+    ''' error alone must be shown.
+    ''' </summary>
+    Sub SalvarRecusadoPeloBanco(salvar As ToolStripButton)
+        Try
+            Valor("set session sql_mode='STRICT_ALL_TABLES'")
+            Responder(Msg("OK"))
+            salvar.PerformClick()
+            Respondido()
+        Finally
+            Valor("set session sql_mode=@@global.sql_mode")
+        End Try
+        Assert.Single(Mensagens)
+        Assert.Contains("Data too long", Mensagens(0))
+    End Sub
+
     Function Valor(sql As String, ParamArray parametros() As Object) As Object
         Return classMySQL.Comando(sql, parametros).ExecuteScalar()
     End Function

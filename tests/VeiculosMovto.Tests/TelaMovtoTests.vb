@@ -92,16 +92,7 @@ Public Class TelaMovtoTests
         tela.LocalizarVeiculoID(2)
         tela.cmbMotivoSaida.SelectedIndex = 0
         tela.txtIndicativo.Text = "INDICATIVO-COM-MAIS-DE-VINTE"
-        Try
-            Valor("set session sql_mode='STRICT_ALL_TABLES'")
-            Responder(Msg("OK"))
-            tela.btSalvar.PerformClick()
-            Respondido()
-        Finally
-            Valor("set session sql_mode=@@global.sql_mode")
-        End Try
-        Assert.Single(Mensagens)
-        Assert.Contains("Data too long", Mensagens(0))
+        SalvarRecusadoPeloBanco(tela.btSalvar)
         Assert.Equal("", tela.txtCodigoPrincipal.Text)
         tela.Close()
     End Sub
