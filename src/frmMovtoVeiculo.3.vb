@@ -326,7 +326,7 @@ Partial Public Class frmMovtoVeiculo
             sSQL2 = sSQL2 & "nome_usuario='" & EscaparSQL(usuario.nome) & "', "        'nome do usuario logado no EVLANEX
             sSQL2 = sSQL2 & "data_usuario='" & Format(Now, "yyyy-MM-dd HH:mm:ss") & "' "
             Dim qtdeRegistros As Integer
-            Call Executar(sSQL2, True, True, qtdeRegistros)
+            If Not Executar(sSQL2, True, True, qtdeRegistros) Then Exit Sub
 
         End If
 
@@ -379,7 +379,7 @@ Partial Public Class frmMovtoVeiculo
         End If
 
         Dim qtdeRegistros As Integer
-        Call Executar(sSQL, True, True, qtdeRegistros)
+        If Not Executar(sSQL, True, True, qtdeRegistros) Then Exit Sub
         If txtCodigoMovto_OS.Text.Length <= 0 Then
             txtCodigoMovto_OS.Text = GetLastInsertID(strBD_Veiculos & ".movto_veiculo_os")
 

@@ -331,7 +331,7 @@ Partial Public Class frmMovtoVeiculo_old
             sql = sql & "nome_usuario='" & EscaparSql(usuario.nome) & "', "
             sql = sql & "data_usuario='" & Format(Now(), "yyyy-MM-dd HH:mm:ss") & "' "
 
-            Executar(sql)
+            If Not Executar(sql) Then Exit Sub
         End If
 
         AddHistorico(txtCodigoPrincipal.Text, "INCLUSÃO DE COLABORADOR" & " (" & txtNomeColaborador.Text & ")")
@@ -387,7 +387,7 @@ Partial Public Class frmMovtoVeiculo_old
             sql = sql & " where id=" & NumeroSql(txtCodigoMovto_OS.Text)
         End If
 
-        Executar(sql)
+        If Not Executar(sql) Then Exit Sub
 
         If txtCodigoMovto_OS.Text.Length <= 0 Then
             txtCodigoMovto_OS.Text = GetLastInsertID(bd_veiculos & ".movto_veiculo_os")

@@ -102,10 +102,10 @@ Public Module Tela
     End Sub
 
     ''' <summary>
-    ''' Clicks Salvar while the database refuses text too long for its column (strict mode): the
+    ''' Clicks a save button while the database refuses text too long for its column (strict mode): the
     ''' error alone must be shown.
     ''' </summary>
-    Sub SalvarRecusadoPeloBanco(salvar As ToolStripButton)
+    Sub SalvarRecusadoPeloBanco(salvar As Object)
         Try
             Valor("set session sql_mode='STRICT_ALL_TABLES'")
             Responder(Msg("OK"))

@@ -86,6 +86,10 @@ Public Class TelaMovtoTests
         Respondido()
         Assert.Equal({"Registro salvo com sucesso."}, Mensagens)
         Assert.Equal(150.0, CDbl(Valor("select km_chegada from veiculos.movto_veiculo where id=@id", "@id", CInt(tela.txtCodigoPrincipal.Text))))
+        tela.LocalizarOSLinkCenter(1001, 1)
+        tela.txtDescricaoOS.Text = New String("X"c, 300)
+        SalvarRecusadoPeloBanco(tela.Button5)
+        Assert.Empty(tela.lvOS.Items)
 
         tela.Close()
         tela = AbrirTela()
