@@ -44,7 +44,10 @@ Partial Public Class frmMovtoVeiculo
 
         ' The order is checked only when both times parse against the departure date, so a blank
         ' or partial time skips it. Equal times are rejected too, so arrival must be strictly
-        ' later.
+        ' later. The times are read with their literals, as a previous save may have left a blank
+        ' one excluding them, and "" would parse as midnight.
+        txtHoraSaida.TextMaskFormat = MaskFormat.IncludeLiterals
+        txtHoraChegada.TextMaskFormat = MaskFormat.IncludeLiterals
         If IsDate(Format(txtData.Value, "dd/MM/yyyy") & " " & txtHoraSaida.Text) And
            IsDate(Format(txtData.Value, "dd/MM/yyyy") & " " & txtHoraChegada.Text) Then
             Dim dtH1 As DateTime = Format(txtData.Value, "dd/MM/yyyy") & " " & txtHoraSaida.Text

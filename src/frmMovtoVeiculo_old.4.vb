@@ -38,7 +38,10 @@ Partial Public Class frmMovtoVeiculo_old
         End If
 
         ' The order of the times is checked only when both hours form valid dates. If either does
-        ' not, the check is skipped.
+        ' not, the check is skipped. The hours are read with their literals, as a previous save
+        ' may have left a blank one excluding them, and "" would parse as midnight.
+        txtHoraSaida.TextMaskFormat = MaskFormat.IncludeLiterals
+        txtHoraChegada.TextMaskFormat = MaskFormat.IncludeLiterals
         If IsDate(Format(txtData.Value, "dd/MM/yyyy") & " " & txtHoraSaida.Text) And IsDate(Format(txtData.Value, "dd/MM/yyyy") & " " & txtHoraChegada.Text) Then
             Dim dataSaidaTemp As Date = Format(txtData.Value, "dd/MM/yyyy") & " " & txtHoraSaida.Text
             ' Arrival uses its own date picker, so a trip past midnight (saída 23:00, chegada

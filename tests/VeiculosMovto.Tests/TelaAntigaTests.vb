@@ -86,13 +86,16 @@ Public Class TelaAntigaTests
     End Sub
 
     <Fact>
-    Sub Salvar_sem_km_de_saida_grava_e_o_que_o_banco_recusa_nao_e_dado_como_salvo()
+    Sub Salvar_sem_km_de_saida_grava_e_de_novo_e_o_que_o_banco_recusa_nao_e_dado_como_salvo()
         AbrirTela().Close()
         Dim tela As frmMovtoVeiculo_old = Abrir(0)
         tela.LocalizarVeiculoID(3)
         tela.cmbMotivoSaida.SelectedIndex = 0
         tela.txtKmSaida.Text = ""
         tela.txtKmChegada.Text = "150"
+        Responder(Msg("OK"))
+        tela.btSalvar.PerformClick()
+        Respondido()
         Responder(Msg("OK"))
         tela.btSalvar.PerformClick()
         Respondido()

@@ -75,12 +75,15 @@ Public Class TelaMovtoTests
     End Sub
 
     <Fact>
-    Sub Salvar_sem_km_de_saida_grava_e_o_que_o_banco_recusa_nao_e_dado_como_salvo()
+    Sub Salvar_sem_km_de_saida_grava_e_de_novo_e_o_que_o_banco_recusa_nao_e_dado_como_salvo()
         Dim tela As frmMovtoVeiculo = AbrirTela()
         tela.LocalizarVeiculoID(2)
         tela.cmbMotivoSaida.SelectedIndex = 0
         tela.txtKmSaida.Text = ""
         tela.txtKmChegada.Text = "150"
+        Responder(Msg("OK"))
+        tela.btSalvar.PerformClick()
+        Respondido()
         Responder(Msg("OK"))
         tela.btSalvar.PerformClick()
         Respondido()
