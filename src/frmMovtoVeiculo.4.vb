@@ -84,7 +84,8 @@ Partial Public Class frmMovtoVeiculo
 
     Private Sub lvColaboradores_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles lvColaboradores.SelectedIndexChanged
         ' Only one selected row fills the fields; several clear them. An emptied selection keeps
-        ' them, as SalvarColaborador removes the row of the driver it adds again and reads them after.
+        ' them, as SalvarColaborador removes the row of the driver it adds again and reads them
+        ' after.
         If lvColaboradores.SelectedItems.Count = 1 Then
             txtCodigoPrincipalColaborador.Text = lvColaboradores.SelectedItems(0).SubItems(0).Text
             txtCodigoColaborador.Text = lvColaboradores.SelectedItems(0).SubItems(0).Text
