@@ -1,4 +1,0 @@
-Partial Class frmMovtoVeiculo
-    Inherits System.Windows.Forms.Form
-
-End Class
