@@ -6,7 +6,7 @@ Partial Public Class frmMovtoVeiculo
 
 #Region "Movimentação"
 
-    Private Sub txtCodigo_KeyDown1(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles txtCodigo.KeyDown
+    Private Sub txtCodigo_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles txtCodigo.KeyDown
         If e.KeyCode = Keys.F3 Then
             PesquisarMovtoVeiculo(Me, "Localizar")
         ElseIf e.KeyCode = Keys.Enter And txtCodigo.Text.Length > 0 Then
@@ -14,7 +14,7 @@ Partial Public Class frmMovtoVeiculo
         End If
     End Sub
 
-    Private Sub txtCodigo_KeyPress1(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles txtCodigo.KeyPress
+    Private Sub txtCodigo_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles txtCodigo.KeyPress
         SomenteInteger(e.KeyChar, txtCodigo)
     End Sub
 

@@ -113,7 +113,7 @@ Partial Public Class frmMovtoVeiculo
         End If
     End Sub
 
-    Private Sub btExcluir_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btInutilizar.Click
+    Private Sub btInutilizar_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btInutilizar.Click
         If txtCodigoPrincipal.Text <> "" Then
             If MsgBox("Deseja Inutilizar o documento selecionado?" & vbNewLine & vbNewLine & _
                       "Atenção: Esse processo é irreversível.", MsgBoxStyle.YesNo + MsgBoxStyle.Question, "Inutilizar Documento") = MsgBoxResult.Yes Then
@@ -169,11 +169,11 @@ Partial Public Class frmMovtoVeiculo
         End If
 
     End Sub
-    Private Sub txtCodigo_GotFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtCodigoVeiculo.GotFocus
+    Private Sub txtCodigoVeiculo_GotFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtCodigoVeiculo.GotFocus
         txtCodigoVeiculo.SelectAll()
     End Sub
 
-    Private Sub txtCodigo_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles txtCodigoVeiculo.KeyDown
+    Private Sub txtCodigoVeiculo_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles txtCodigoVeiculo.KeyDown
         If e.KeyCode = Keys.F3 Then
             PesquisarVeiculo(Me, "LocalizarVeiculoID")
         ElseIf e.KeyCode = Keys.Enter And txtCodigoVeiculo.Text.Length > 0 Then
@@ -271,7 +271,7 @@ Partial Public Class frmMovtoVeiculo
         txtIndicativo.Select()
         txtIndicativo.SelectAll()
     End Sub
-    Private Sub txtCodigo_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles txtCodigoVeiculo.KeyPress
+    Private Sub txtCodigoVeiculo_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles txtCodigoVeiculo.KeyPress
         SomenteInteger(e.KeyChar, txtCodigoVeiculo)
     End Sub
 

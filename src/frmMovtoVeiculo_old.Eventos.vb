@@ -32,7 +32,7 @@ Partial Public Class frmMovtoVeiculo_old
     End Sub
 
 
-    Private Sub txtCodigo_KeyDown1(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles txtCodigo.KeyDown
+    Private Sub txtCodigo_KeyDown(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles txtCodigo.KeyDown
         If e.KeyCode = Keys.F3 Then
             PesquisarMovtoVeiculo(Me, "Localizar")
         ElseIf e.KeyCode = Keys.Enter And txtCodigo.Text.Length > 0 Then
@@ -40,11 +40,11 @@ Partial Public Class frmMovtoVeiculo_old
         End If
     End Sub
 
-    Private Sub txtCodigo_KeyPress1(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles txtCodigo.KeyPress
+    Private Sub txtCodigo_KeyPress(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles txtCodigo.KeyPress
         SomenteInteger(e.KeyChar, txtCodigo, False)
     End Sub
 
-    Private Sub lv_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles lvColaboradores.SelectedIndexChanged
+    Private Sub lvColaboradores_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles lvColaboradores.SelectedIndexChanged
         ' The boxes are filled only when exactly one row is selected. Several selected rows clear
         ' them, so they never show one row out of many. An emptied selection keeps them, as
         ' SalvarColaborador removes the row of the member it adds again and reads them after.
@@ -113,7 +113,7 @@ Partial Public Class frmMovtoVeiculo_old
         End If
     End Sub
 
-    Private Sub txtCodigoOS_KeyDown(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles txtProtocolo.KeyDown
+    Private Sub txtProtocolo_KeyDown(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles txtProtocolo.KeyDown
         If e.KeyCode = Keys.F3 Then
             btPesqOS.PerformClick()
         ElseIf e.KeyCode = Keys.Enter And txtProtocolo.Text.Length > 0 Then
@@ -237,12 +237,12 @@ Partial Public Class frmMovtoVeiculo_old
         PesquisarColaborador(Me, "LocalizarColaborador")
     End Sub
 
-    Private Sub btHoraInicioMunk_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btHoraInicioMunck.Click
+    Private Sub btHoraInicioMunck_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btHoraInicioMunck.Click
         ' The crane start and end times use the same 24-hour format as departure and arrival.
         txtMunckInicio.Text = Format(Now, "HH:mm")
     End Sub
 
-    Private Sub btHoraFimMunk_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btHoraFimMunck.Click
+    Private Sub btHoraFimMunck_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btHoraFimMunck.Click
         txtMunckFim.Text = Format(Now, "HH:mm")
     End Sub
 

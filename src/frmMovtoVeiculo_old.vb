@@ -100,7 +100,7 @@ Partial Public Class frmMovtoVeiculo_old
         End If
     End Sub
 
-    Private Sub btExcluir_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btInutilizar.Click
+    Private Sub btInutilizar_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btInutilizar.Click
         If txtCodigoPrincipal.Text <> "" Then
             If MsgBox("Deseja Inutilizar o documento selecionado?" & vbCrLf & vbCrLf & "Atenção: Esse processo é irreversível.", MsgBoxStyle.Question + MsgBoxStyle.YesNo, "Inutilizar Documento") = MsgBoxResult.Yes Then
                 Dim oInut As New frmInutilizacao
@@ -167,11 +167,11 @@ Partial Public Class frmMovtoVeiculo_old
 
     End Sub
 
-    Private Sub txtCodigo_GotFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtCodigoVeiculo.GotFocus
+    Private Sub txtCodigoVeiculo_GotFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtCodigoVeiculo.GotFocus
         txtCodigoVeiculo.SelectAll()
     End Sub
 
-    Private Sub txtCodigo_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles txtCodigoVeiculo.KeyDown
+    Private Sub txtCodigoVeiculo_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles txtCodigoVeiculo.KeyDown
         If e.KeyCode = Keys.F3 Then
             PesquisarVeiculo(Me, "LocalizarVeiculoID")
         ElseIf e.KeyCode = Keys.Enter And txtCodigoVeiculo.Text.Length > 0 Then
@@ -270,7 +270,7 @@ Partial Public Class frmMovtoVeiculo_old
         Dim strSQL As String = "select * from " & bd_veiculos & ".equipe e, " & bd_veiculos & ".equipe_det d where e.id=d.id_equipe"
     End Sub
 
-    Private Sub txtCodigo_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles txtCodigoVeiculo.KeyPress
+    Private Sub txtCodigoVeiculo_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles txtCodigoVeiculo.KeyPress
         classPrincipal.SomenteInteger(e.KeyChar, txtCodigoVeiculo, False)
     End Sub
 
