@@ -27,8 +27,7 @@ Partial Public Class frmMovtoVeiculo
                 If IsDBNull(rs("acoc_dt_emissao").Value) = False Then
                     ' An order whose ACOC emission date is in a closed period cannot be linked to
                     ' a trip.
-                    Dim bloqueada As Boolean = OrdemBloqueada(rs("acoc_dt_emissao").Value, strBD_Vida)
-                    If bloqueada Then
+                    If OrdemBloqueada(rs("acoc_dt_emissao").Value, strBD_Vida) Then
                         MsgBox("Esta ordem não pode ser utilizada pois o ACOC já foi emitido!", MsgBoxStyle.OkOnly + MsgBoxStyle.Exclamation)
                         Exit Sub
                     End If
@@ -83,10 +82,9 @@ Partial Public Class frmMovtoVeiculo
     End Sub
 
     Private Sub txtCodigoColaborador_KeyDown(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles txtCodigoColaborador.KeyDown
-        ' 114 is the F3 key code and 13 is Enter.
-        If e.KeyCode = 114 Then
+        If e.KeyCode = Keys.F3 Then
             PesquisarColaborador(Me, "LocalizarColaborador")
-        ElseIf e.KeyCode = 13 And txtCodigoColaborador.Text.Length > 0 Then
+        ElseIf e.KeyCode = Keys.Enter And txtCodigoColaborador.Text.Length > 0 Then
             LocalizarColaborador(txtCodigoColaborador.Text)
         End If
     End Sub
@@ -233,9 +231,7 @@ Partial Public Class frmMovtoVeiculo
                 End If
 
                 Dim ano_mes As Integer = GetConfig("ano_mes", Nothing, strBD_Veiculos, "")
-                Dim ano_mes_saida As Integer = 0
-
-                ano_mes_saida = Format(txtData.Value, "yyyyMM")
+                Dim ano_mes_saida As Integer = Format(txtData.Value, "yyyyMM")
 
                 ' The month values are yyyyMM integers, so the year fills the high digits and a
                 ' plain numeric comparison follows calendar order across year ends. The arrival
@@ -268,7 +264,7 @@ Partial Public Class frmMovtoVeiculo
         Dim sSQL As String
 
         sSQL = "insert into " & strBD_Veiculos & ".movto_veiculo_historico set "
-        Dim item As New ListViewItem
+        Dim item As ListViewItem
         Dim now_ As Date = Now
 
         sSQL &= "id_movto_veiculo=" & id_movto & ","
@@ -297,7 +293,7 @@ Partial Public Class frmMovtoVeiculo
         sSQL = "select * from " & strBD_Veiculos & ".movto_veiculo_historico where id_movto_veiculo=" & id_movto & " order by data"
 
         Dim rs As New ADODB.Recordset
-        Dim item As New ListViewItem
+        Dim item As ListViewItem
         lvHistorico.Items.Clear()
 
         If Consultar(sSQL, rs) Then

@@ -68,7 +68,6 @@ Partial Public Class frmMovtoVeiculo
         anoMesCorteFaturamento = GetConfig("ano_mes", Nothing, strBD_Veiculos, "")
 
         '*verificação da data para o mês que já está ou não fechado com faturamento
-        anoMesDocumento = 0
         anoMesDocumento = Format(txtData.Value, "yyyyMM")
 
         ' Months compare as yyyyMM integers, so December of one year sorts below January of the
@@ -311,9 +310,7 @@ Partial Public Class frmMovtoVeiculo
             If Convert.ToDouble(item.SubItems(0).Text) = Convert.ToDouble(txtCodigoPrincipalColaborador.Text) Then
                 Dim sSQL1 As String = "DELETE FROM " & strBD_Veiculos & ".`movto_veiculo_det` WHERE `id_movto_veiculo` = " & NumeroSQL(txtCodigoPrincipal.Text) & " AND `id_colaborador` = " & NumeroSQL(txtCodigoPrincipalColaborador.Text) & " "
                 Dim qtdeRegistros As Integer
-                Dim excluiuItensLista As Boolean
-                excluiuItensLista = Executar(sSQL1, True, True, qtdeRegistros)
-                If excluiuItensLista Then item.Remove()
+                If Executar(sSQL1, True, True, qtdeRegistros) Then item.Remove()
 
             End If
 
@@ -364,7 +361,7 @@ Partial Public Class frmMovtoVeiculo
 
         End If
 
-        Dim item As New ListViewItem()
+        Dim item As ListViewItem
         Dim sSQL As String = "insert into " & strBD_Veiculos & ".movto_veiculo_os set "
         ' A filled row key means the list entry is being edited, so the row is updated instead of
         ' inserted.

@@ -131,7 +131,6 @@ Partial Public Class frmMovtoVeiculo
 
     Sub Inutilizar()
         Dim sSQL As String = ""
-        Dim rst As New ADODB.Recordset
         Dim id As Double
 
         ' The text is converted implicitly to Double, so it must hold a number. The click handler

@@ -214,7 +214,6 @@ Partial Public Class frmMovtoVeiculo_old
                     lblStatus.Text = "Editável"
                 End If
                 ano_mes_fechamento = classPrincipal.GetConfig("ano_mes", Nothing, bd_veiculos, "")
-                ano_mes = 0
                 ano_mes = CInt(Format(txtData.Value, "yyyyMM"))
                 ' Closed-month lock: yyyyMM integers compare in calendar order, e.g. 202403 <
                 ' 202404 locks a March trip once April is the closing month. The arrival month is
@@ -248,7 +247,7 @@ Partial Public Class frmMovtoVeiculo_old
 
 #Region "Histórico"
     Private Sub AddHistorico(id_movto As Double, historico As String)
-        Dim sql As String, item As New ListViewItem, dt As Date
+        Dim sql As String, item As ListViewItem, dt As Date
         sql = "insert into " & bd_veiculos & ".movto_veiculo_historico set "
         ' The time is captured once so the stored row and the list row carry the same timestamp.
         dt = Now
@@ -269,7 +268,7 @@ Partial Public Class frmMovtoVeiculo_old
         ' Sorting by data shows the history in chronological order.
         Dim sql As String = "select * from " & bd_veiculos & ".movto_veiculo_historico where id_movto_veiculo=" & id_movto & " order by data"
         Dim rs As New ADODB.Recordset
-        Dim item As New ListViewItem
+        Dim item As ListViewItem
         lvHistorico.Items.Clear()
         If classMySQL.Consultar(sql, rs, True, True) Then
             If rs.RecordCount > 0 Then

@@ -63,9 +63,7 @@ Partial Public Class frmMovtoVeiculo_old
         ' ano_mes is the first open month as a yyyyMM integer, and any earlier month is closed.
         ' For example, with 202403 configured, 202402 < 202403 is refused.
         Dim anoMes As Integer = GetConfig("ano_mes", Nothing, bd_veiculos, "")
-        Dim anoMesTemp As Integer = 0
-
-        anoMesTemp = Format(txtData.Value, "yyyyMM")
+        Dim anoMesTemp As Integer = Format(txtData.Value, "yyyyMM")
 
         If anoMesTemp < anoMes Then
             Dim mes As String
@@ -285,9 +283,7 @@ Partial Public Class frmMovtoVeiculo_old
     ''' </summary>
     Private Sub SalvarColaborador()
         If txtCodigoPrincipal.Text = "" Then
-            Dim x As Boolean = MsgBox("É necessário salvar o documento antes de continuar." & vbNewLine & "Deseja salvar agora?", MsgBoxStyle.YesNo Or MsgBoxStyle.Question, "Salvamento requerido") = MsgBoxResult.No
-
-            If x Then
+            If MsgBox("É necessário salvar o documento antes de continuar." & vbNewLine & "Deseja salvar agora?", MsgBoxStyle.YesNo Or MsgBoxStyle.Question, "Salvamento requerido") = MsgBoxResult.No Then
                 Exit Sub
             End If
 
@@ -313,9 +309,7 @@ Partial Public Class frmMovtoVeiculo_old
         ' insert, so repeating an add does not duplicate it.
         For Each item In lvColaboradores.Items
             If Convert.ToDouble(item.SubItems(0).Text) = Convert.ToDouble(txtCodigoPrincipalColaborador.Text) Then
-                Dim excluiu As Boolean = Executar("DELETE FROM " & bd_veiculos & ".`movto_veiculo_det` WHERE `id_movto_veiculo` = " & NumeroSql(txtCodigoPrincipal.Text) & " AND `id_colaborador` = " & NumeroSql(txtCodigoPrincipalColaborador.Text) & " ")
-
-                If excluiu Then
+                If Executar("DELETE FROM " & bd_veiculos & ".`movto_veiculo_det` WHERE `id_movto_veiculo` = " & NumeroSql(txtCodigoPrincipal.Text) & " AND `id_colaborador` = " & NumeroSql(txtCodigoPrincipalColaborador.Text) & " ") Then
                     item.Remove()
                 End If
             End If
@@ -356,9 +350,7 @@ Partial Public Class frmMovtoVeiculo_old
     ''' </summary>
     Private Sub SalvarOS()
         If txtCodigoPrincipal.Text.Length < 1 Then
-            Dim x As Boolean = MsgBox("É necessário salvar o documento antes de continuar." & vbNewLine & "Deseja salvar agora?", MsgBoxStyle.YesNo Or MsgBoxStyle.Question, "Salvamento requerido") = MsgBoxResult.No
-
-            If x Then
+            If MsgBox("É necessário salvar o documento antes de continuar." & vbNewLine & "Deseja salvar agora?", MsgBoxStyle.YesNo Or MsgBoxStyle.Question, "Salvamento requerido") = MsgBoxResult.No Then
                 Exit Sub
             End If
 
@@ -376,7 +368,7 @@ Partial Public Class frmMovtoVeiculo_old
             Exit Sub
         End If
 
-        Dim item As New ListViewItem
+        Dim item As ListViewItem
 
         Dim sql As String = "insert into " & bd_veiculos & ".movto_veiculo_os set "
 

@@ -119,7 +119,6 @@ Partial Public Class frmMovtoVeiculo_old
 
         Dim id_movto_veiculo As Double
         Dim strSQLAuxVeiculo As String = ""
-        Dim rst As New Recordset
 
         ' The id is copied out before LimparForm can clear the text box, so AddHistorico still
         ' gets the voided entry's id.

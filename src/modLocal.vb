@@ -76,7 +76,6 @@ Module modLocal
 	
 	Public Function validaCnpj(cnpj As String) As Boolean
 		Dim Soma As Integer
-		Dim Resto As Integer
 		Dim Dig1 As Integer
 		Dim Dig2 As Integer
 		Dim Multiplicador As Integer
