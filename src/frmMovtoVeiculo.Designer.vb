@@ -113,7 +113,7 @@ Partial Public Class frmMovtoVeiculo
     Private gDescricao As String
     Private mes_ano As String
     Private str_mes_ano As String
-    Private dt_incio As Date
+    Private dt_inicio As Date
     Private dt_fim As Date
     Private protocolo As Double
     Private sub_protocolo As Integer

@@ -49,7 +49,7 @@ Partial Public Class frmMovtoVeiculo
     Private Sub Button3_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button3.Click
         ' The search lists only ODD, ODI and ODS orders whose ACOC was issued within the current
         ' period, or was never issued (null or a zero date).
-        PesquisarOrdem(Me, "LocalizarOrdem", strBD_Vida, "`modelo_ordem` IN('ODD', 'ODI', 'ODS') and (acoc_dt_emissao between '" & Format(dt_incio, "yyyy-MM-dd") & "' and '" & Format(dt_fim, "yyyy-MM-dd") & "' or isnull(acoc_dt_emissao) or acoc_dt_emissao = '0000-00-00' )")
+        PesquisarOrdem(Me, "LocalizarOrdem", strBD_Vida, "`modelo_ordem` IN('ODD', 'ODI', 'ODS') and (acoc_dt_emissao between '" & Format(dt_inicio, "yyyy-MM-dd") & "' and '" & Format(dt_fim, "yyyy-MM-dd") & "' or isnull(acoc_dt_emissao) or acoc_dt_emissao = '0000-00-00' )")
 
     End Sub
 
@@ -222,11 +222,11 @@ Partial Public Class frmMovtoVeiculo
                 ' are disabled. The closed-month check below still runs afterwards.
                 If IsDBNull(rs("data_cancelamento").Value) = False Then
                     DestravarCampos(False)
-                    lblImageStatus.Image = il.Images(0)
+                    lblImageStatus.Image = il.Images("remove.png")
                     lblStatus.Text = "Inutilizado"
                 Else
                     DestravarCampos(True)
-                    lblImageStatus.Image = il.Images(2)
+                    lblImageStatus.Image = il.Images("add.png")
                     lblStatus.Text = "Editável"
                 End If
 

@@ -17,10 +17,10 @@ Partial Public Class frmMovtoVeiculo
         str_mes_ano = Mid(mes_ano, 5, 2) & "/" & Mid(mes_ano, 1, 4)
         ' Convert.ToDateTime uses the current culture, so "01/MM/yyyy" parses as the first day of
         ' the month only under a day-first culture.
-        dt_incio = Convert.ToDateTime("01/" & str_mes_ano)
+        dt_inicio = Convert.ToDateTime("01/" & str_mes_ano)
         ' One month forward, then one day back, gives the last day of the same month. For March
         ' that is the 31st.
-        dt_fim = dt_incio.AddMonths(1).AddDays(-1)
+        dt_fim = dt_inicio.AddMonths(1).AddDays(-1)
         ' Both start at zero before InitializeComponent. They keep the caller's values only after
         ' the assignments below; Load treats zero as "no protocol".
         protocolo = 0
@@ -62,8 +62,9 @@ Partial Public Class frmMovtoVeiculo
         DestravarCampos(True)
         BloquearCampos(False)
 
-        ' Image 2 of il is the icon for the editable state, paired with the status text below.
-        lblImageStatus.Image = il.Images.Item(2)
+        ' The add.png image of il is the icon for the editable state, paired with the status text
+        ' below.
+        lblImageStatus.Image = il.Images("add.png")
         lblStatus.Text = "Editável"
         chkODD.Checked = False
         chkODD.Visible = False

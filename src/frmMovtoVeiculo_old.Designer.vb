@@ -77,7 +77,7 @@ Partial Public Class frmMovtoVeiculo_old
     ''' Date fields hold Date.MinValue until assigned, so a comparison made before a value is set
     ''' sees that minimum rather than an empty value.
     ''' </summary>
-    Private dt_incio As Date
+    Private dt_inicio As Date
     Private dt_fim As Date
 
     ''' <summary>

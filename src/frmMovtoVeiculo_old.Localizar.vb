@@ -41,10 +41,10 @@ Partial Public Class frmMovtoVeiculo_old
             MsgBox("Não foi possível localizar a integração com o módulo Vida.NET!" & vbNewLine & vbNewLine & _
             "Verifique a propriedade `bd.integracao.vida` na configuração.", MsgBoxStyle.Exclamation, "Vida.NET não localizado")
         Else
-            ' The order search only offers ODD, ODI and ODS orders issued between dt_incio and
+            ' The order search only offers ODD, ODI and ODS orders issued between dt_inicio and
             ' dt_fim, plus orders with no issue date (NULL or the zero date '0000-00-00').
             modPesquisa.PesquisarOrdem(Me, "LocalizarOrdem", bd_vida, "`modelo_ordem` IN('ODD', 'ODI', 'ODS') and (acoc_dt_emissao between '" & _
-                                Format(dt_incio, "yyyy-MM-dd") & "' and '" & Format(dt_fim, "yyyy-MM-dd") & "' or isnull(acoc_dt_emissao) or acoc_dt_emissao = '0000-00-00' )")
+                                Format(dt_inicio, "yyyy-MM-dd") & "' and '" & Format(dt_fim, "yyyy-MM-dd") & "' or isnull(acoc_dt_emissao) or acoc_dt_emissao = '0000-00-00' )")
         End If
     End Sub
     Private Sub txtCodigoOrdem_GotFocus(sender As Object, e As EventArgs) Handles txtCodigoOrdem.GotFocus
@@ -206,11 +206,11 @@ Partial Public Class frmMovtoVeiculo_old
                 ' cancel and crew controls are disabled.
                 If Not IsDBNull(rs.Fields("data_cancelamento").Value) Then
                     Call DestravarCampos(False)
-                    lblImageStatus.Image = il.Images(0)
+                    lblImageStatus.Image = il.Images("remove.png")
                     lblStatus.Text = "Inutilizado"
                 Else
                     Call DestravarCampos(True)
-                    lblImageStatus.Image = il.Images(2)
+                    lblImageStatus.Image = il.Images("add.png")
                     lblStatus.Text = "Editável"
                 End If
                 ano_mes_fechamento = classPrincipal.GetConfig("ano_mes", Nothing, bd_veiculos, "")

@@ -12,12 +12,12 @@ Partial Public Class frmMovtoVeiculo_old
         bd_vida = pStrBD_Vida
         mes_ano = classPrincipal.GetConfig("ano_mes", Nothing, bd_veiculos, "")
         ' ano_mes is read as "yyyyMM". For example, "202403" becomes "03/2024", then "01/03/2024",
-        ' so dt_incio is the first of that month and dt_fim its last day (31 March).
+        ' so dt_inicio is the first of that month and dt_fim its last day (31 March).
         ' Convert.ToDateTime parses with the current culture, so this relies on a day-first date
         ' format.
         str_mes_ano = Mid(mes_ano, 5, 2) + "/" + Mid(mes_ano, 1, 4)
-        dt_incio = Convert.ToDateTime("01" + "/" + str_mes_ano)
-        dt_fim = dt_incio.AddMonths(1).AddDays(-1)
+        dt_inicio = Convert.ToDateTime("01" + "/" + str_mes_ano)
+        dt_fim = dt_inicio.AddMonths(1).AddDays(-1)
         protocolo = pProtocolo
         sub_protocolo = pSub_Protocolo
         id_movto_veiculo = pId_Movto_Veiculo
@@ -49,7 +49,7 @@ Partial Public Class frmMovtoVeiculo_old
         classPrincipal.LimparForm(Me)
         DestravarCampos(True)
         BloquearCampos(False)
-        lblImageStatus.Image = il.Images(2)
+        lblImageStatus.Image = il.Images("add.png")
         lblStatus.Text = "Editável"
         chkODD.Checked = False
         ' New entries start with chkODD unchecked and hidden.
