@@ -8,18 +8,11 @@ Partial Public Class frmMovtoVeiculo_old
     'Form overrides dispose to clean up the component list.
     <System.Diagnostics.DebuggerNonUserCode()> _
     Protected Overrides Sub Dispose(ByVal disposing As Boolean)
-        ' The Finally makes sure the base Form still releases its window handle and child controls
-        ' even if disposing the component container throws.
         Try
-            ' When disposing is False the call comes from the finalizer, so other managed objects
-            ' must not be touched. components stays Nothing when the designer created nothing that
-            ' needs a container.
             If disposing AndAlso components IsNot Nothing Then
                 components.Dispose()
             End If
         Finally
-            ' This runs last, after the container is cleaned up, and on both the explicit and the
-            ' finalizer path.
             MyBase.Dispose(disposing)
         End Try
     End Sub
@@ -62,10 +55,6 @@ Partial Public Class frmMovtoVeiculo_old
     Friend WithEvents txtMunckInicio As System.Windows.Forms.MaskedTextBox
     Friend WithEvents Label16 As System.Windows.Forms.Label
 
-    ''' <summary>
-    ''' This is Public, so code outside the form can read or change it at any time, not only this
-    ''' form's own handlers.
-    ''' </summary>
     Public tipo_pesquisa As Integer
 
     Private gDescricao As String
@@ -73,16 +62,9 @@ Partial Public Class frmMovtoVeiculo_old
     ' objetos de pesquisas
     Private mes_ano As String
     Private str_mes_ano As String
-    ''' <summary>
-    ''' Date fields hold Date.MinValue until assigned, so a comparison made before a value is set
-    ''' sees that minimum rather than an empty value.
-    ''' </summary>
     Private dt_inicio As Date
     Private dt_fim As Date
 
-    ''' <summary>
-    ''' These Strings stay Nothing until something assigns them.
-    ''' </summary>
     Private bd_melrelia As String
     Private bd_veiculos As String
     Private bd_vida As String
@@ -90,10 +72,6 @@ Partial Public Class frmMovtoVeiculo_old
     Private protocolo As String
     Private sub_protocolo As String
 
-    ''' <summary>
-    ''' This starts at 0 until assigned, so this field alone cannot tell a stored 0 from a value
-    ''' that was never set.
-    ''' </summary>
     Private id_movto_veiculo As Integer
 
 End Class
