@@ -80,36 +80,36 @@ Partial Public Class frmMovtoVeiculo_old
         ' When the LinkCenter setting is present, open orders are searched there. Otherwise the
         ' billing request table is searched.
         If GetConfig("bd.integracao.linkcenter", , bd_veiculos) <> "" Then
-            Dim f1 As New Apoio.UI.frmPesquisaSimples()
-            f1.p1FormOrigem = Me
+            Dim pesquisa As New Apoio.UI.frmPesquisaSimples()
+            pesquisa.p1FormOrigem = Me
             ' The callback is passed by name as a string, so renaming LocalizarOSLinkCenter or
             ' LocalizarOS breaks the search without a compile error.
-            f1.p2MetodoOrigem = "LocalizarOSLinkCenter"
-            f1.p3Tabela = bd_linkcenter & ".os"
+            pesquisa.p2MetodoOrigem = "LocalizarOSLinkCenter"
+            pesquisa.p3Tabela = bd_linkcenter & ".os"
             ' Only orders with no completion date and no cancellation date are listed.
-            f1.p4CriterioOpcional = "isnull(data_conclusao) and isnull(data_cancelamento)"
-            f1.p5OrdemListagem = "data desc"
-            f1.p6Colunas = modPesquisa.p6OS_lc
-            f1.p7ColunasLista = modPesquisa.p7OS_lc
-            f1.p8ColunasFiltro = modPesquisa.p8OS_lc
-            f1.p9RetornarResultado = True
+            pesquisa.p4CriterioOpcional = "isnull(data_conclusao) and isnull(data_cancelamento)"
+            pesquisa.p5OrdemListagem = "data desc"
+            pesquisa.p6Colunas = modPesquisa.p6OS_lc
+            pesquisa.p7ColunasLista = modPesquisa.p7OS_lc
+            pesquisa.p8ColunasFiltro = modPesquisa.p8OS_lc
+            pesquisa.p9RetornarResultado = True
             ' The two returned columns become the id and id_sub arguments of
             ' LocalizarOSLinkCenter.
-            f1.p11QtdeColunasRetorno = 2
-            f1.Show(Me)
+            pesquisa.p11QtdeColunasRetorno = 2
+            pesquisa.Show(Me)
         Else
-            Dim f1 As New Apoio.UI.frmPesquisaSimples()
-            f1.p1FormOrigem = Me
-            f1.p2MetodoOrigem = "LocalizarOS"
-            f1.p3Tabela = GetConfig("bd.integracao.faturamento") & ".solserv"
-            f1.p4CriterioOpcional = ""
-            f1.p5OrdemListagem = "data_soli desc"
-            f1.p6Colunas = modPesquisa.p6OS
-            f1.p7ColunasLista = modPesquisa.p7OS
-            f1.p8ColunasFiltro = modPesquisa.p8OS
+            Dim pesquisa As New Apoio.UI.frmPesquisaSimples()
+            pesquisa.p1FormOrigem = Me
+            pesquisa.p2MetodoOrigem = "LocalizarOS"
+            pesquisa.p3Tabela = GetConfig("bd.integracao.faturamento") & ".solserv"
+            pesquisa.p4CriterioOpcional = ""
+            pesquisa.p5OrdemListagem = "data_soli desc"
+            pesquisa.p6Colunas = modPesquisa.p6OS
+            pesquisa.p7ColunasLista = modPesquisa.p7OS
+            pesquisa.p8ColunasFiltro = modPesquisa.p8OS
 
-            f1.p9RetornarResultado = True
-            f1.Show(Me)
+            pesquisa.p9RetornarResultado = True
+            pesquisa.Show(Me)
         End If
     End Sub
 
